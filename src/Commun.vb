@@ -129,6 +129,7 @@ Public Class Commun
                 ' next file.
                 Try
                     TraiterDocument(Fichiers(pos).Nom)
+                    Fichiers(pos).Nom = Guid & Fichiers(pos).Nom
                 Catch ex As Exception
                     ' The leading 1 or 2 in the text tells which catch produced the message.
                     MessageBox.Show("1" & Erreurs.Services.Recuperation.Message & Erreurs.General.Informations(ex), Erreurs.Services.Recuperation.Titre, Erreurs.Services.Recuperation.Boutons, Erreurs.Services.Recuperation.Icone)
@@ -166,9 +167,9 @@ Public Class Commun
         ' The size reported by the server bounds the loop below: blocks are requested until the
         ' bytes written reach or pass it.
         Dim luTaille As Long = oServices_Fichiers.ObtenirTaille(nom)
-        ' The local path is the working folder plus the unchanged file name. For example, the name
-        ' a.pdf gives C:\Temp/RalneVik/a.pdf.
-        Dim luFichierChemin As String = RepertoireClient & "/" & RepertoireClientDossier & "/" & nom
+        ' The local path is the working folder plus this instance's Guid prefix and the file name,
+        ' so that SupprimerFichiersClient finds it.
+        Dim luFichierChemin As String = RepertoireClient & "/" & RepertoireClientDossier & "/" & Guid & nom
 
         Try
             Using FS As New System.IO.FileStream(luFichierChemin, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)

@@ -29,7 +29,7 @@ Public Class ListeFichiers
     ''' Index must be between 0 and Nombre - 1; otherwise the ArrayList throws
     ''' ArgumentOutOfRangeException.
     ''' </summary>
-    Default Public ReadOnly Property Fichiers(ByVal Index As Short) As Fichier
+    Default Public ReadOnly Property Item(ByVal Index As Short) As Fichier
         Get
 
             Return Liste(Index)

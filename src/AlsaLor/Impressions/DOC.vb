@@ -8,7 +8,7 @@
 ' Word and shows a message.
 Imports System.Runtime.InteropServices
 Imports System.Threading
-Imports RalneVik.Configuration
+Imports RalneVik.CopieMemoire
 Imports RalneVik.Dialogues
 Imports Word = Microsoft.Office.Interop.Word
 Imports Office = Microsoft.Office.Core
@@ -17,7 +17,7 @@ Namespace AlsaLor.Impressions
 <ProgId("AlsaLor.Impressions.DOC.1.10")>
 <ComVisible(True)>
 Public Class DOC
-    Inherits RalneVik.AlsaLor.Impressions.Commun
+    Inherits RalneVik.Commun
     ''' <summary>
     ''' WithEvents lets WordAvantImpression receive DocumentBeforePrint; only
     ''' LancerVisualisationSuite assigns it, and CacherMenusInutiles relies on it being assigned

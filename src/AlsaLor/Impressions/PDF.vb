@@ -1,9 +1,9 @@
 #Region "Imports"
 
 Imports System.IO
-Imports RalneVik.AlsaLor.Impressions.Divers
+Imports RalneVik.Dialogues
 Imports System.Windows.Forms
-Imports RalneVik.AlsaLor.Comptes
+Imports RalneVik.Erreurs
 
 #End Region
 
@@ -274,6 +274,9 @@ Partial Public Class PDF
         MessageBox.Show("Aucune version d'Acrobat Reader supportée par la composante AlsaLorRapport est installée sur ce poste." & vbCrLf & "Les versions supportées sont : Acrobat Reader 7, 8, 9, 10 et 11.", "Erreur", MessageBoxButtons.OK, MessageBoxIcon.Error)
       End Try
     End If
+    VersionActive = New ParametresVersionAdobe(_VersionAcrobatClient, _RegistreAcrobat_AVGeneral, "", "", _ExecutableClientAcrobat,
+      If(_VersionAcrobatClient = "9.0" Or _VersionAcrobatClient = "10.0" Or _VersionAcrobatClient = "11.0", 35, 23),
+      If(_VersionAcrobatClient = "8.0", 15, If(_VersionAcrobatClient = "9.0" Or _VersionAcrobatClient = "10.0", 20, If(_VersionAcrobatClient = "11.0", 22, 5))))
     Return _ExecutableClientAcrobat
   End Function
 
@@ -358,6 +361,11 @@ Partial Public Class PDF
 #End Region
 
 #Region "Propriétés Publiques"
+
+  ''' <summary>
+  ''' The Acrobat version that ChoisirAcrobatAUtiliser picked, with the sizes FormulairePDF covers.
+  ''' </summary>
+  Public Property VersionActive As ParametresVersionAdobe
 
   ''' <summary>
   ''' Changing this value does not probe again. It only changes which extra values

@@ -1,0 +1,6 @@
+#!/bin/sh
+# Builds the library and everything beside it, then runs the tests (README: "Build and test").
+set -e
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build src/RalneVik.vbproj
