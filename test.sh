@@ -4,3 +4,5 @@ set -e
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build src/RalneVik.vbproj
+dotnet build stubs/Services/Services.vbproj
+dotnet build exemple/Exemple.vbproj

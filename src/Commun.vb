@@ -244,6 +244,7 @@ Public Class Commun
 
         ' Runs AuditerConsultationSuite on a new thread and returns at once; the caller is never
         ' told whether the audit succeeded.
+        If Not ServiceWebAudit Then Return
         Dim oAuditer As New System.Threading.Thread(AddressOf AuditerConsultationSuite)
 
         oAuditer.Start()
@@ -290,6 +291,7 @@ Public Class Commun
     Public Sub AuditerImpression()
 
         ' Same pattern as AuditerConsultation: a new thread, no waiting and no result returned.
+        If Not ServiceWebAudit Then Return
         Dim oAuditer As New System.Threading.Thread(AddressOf AuditerImpressionSuite)
 
         oAuditer.Start()
@@ -334,6 +336,7 @@ Public Class Commun
     ''' <remarks>Permet de contrôler la diffusion des fichiers et d'estimer le nombre de fichiers diffusés vers l'extérieur.</remarks>
     Public Sub AuditerCopie()
 
+        If Not ServiceWebAudit Then Return
         Dim oAuditer As New System.Threading.Thread(AddressOf AuditerCopieSuite)
 
         oAuditer.Start()
