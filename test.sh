@@ -5,4 +5,5 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build src/RalneVik.vbproj
 dotnet build stubs/Services/Services.vbproj
+dotnet build stubs/Acrobat/AcroRd32.vbproj
 dotnet build exemple/Exemple.vbproj
