@@ -7,3 +7,5 @@ dotnet build src/RalneVik.vbproj
 dotnet build stubs/Services/Services.vbproj
 dotnet build stubs/Acrobat/AcroRd32.vbproj
 dotnet build exemple/Exemple.vbproj
+dotnet build tests/Tests.vbproj
+xvfb-run -a mono "$HOME/.nuget/packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe" tests/bin/Tests.dll --inprocess --work=tests/bin
