@@ -8,4 +8,5 @@ dotnet build stubs/Services/Services.vbproj
 dotnet build stubs/Acrobat/AcroRd32.vbproj
 dotnet build exemple/Exemple.vbproj
 dotnet build tests/Tests.vbproj
-xvfb-run -a mono "$HOME/.nuget/packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe" tests/bin/Tests.dll --inprocess --work=tests/bin
+PAQUETS=$(dotnet nuget locals global-packages --list | sed "s/^global-packages: //")
+timeout 900 xvfb-run -a mono "$PAQUETS/nunit.consolerunner/3.22.0/tools/nunit3-console.exe" tests/bin/Tests.dll --inprocess --work=tests/bin

@@ -51,6 +51,14 @@ Public Class Environnement
         If Serveur IsNot Nothing AndAlso Not Serveur.HasExited Then Serveur.Kill()
     End Sub
 
+    ''' <summary>
+    ''' DOC's print thread waits 3 s after its audit before it quits Word; a thread still running
+    ''' when the run ends is aborted, and its Catch then shows a message that nobody closes.
+    ''' </summary>
+    Public Shared Sub AttendreFinImpressionWord()
+        Thread.Sleep(4000)
+    End Sub
+
     ''' <summary>Pumps this thread's messages until Condition holds, for Secondes at most.</summary>
     Public Shared Function Patienter(Condition As Func(Of Boolean), Optional Secondes As Double = 30) As Boolean
         Dim Fin As DateTime = DateTime.Now.AddSeconds(Secondes)

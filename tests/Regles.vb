@@ -47,7 +47,7 @@ Public Class Regles
         C.Executer()
         Dim Apercu = Formulaire(Function(f) TypeOf f Is AlsaLor.Impressions.FormulairePDF)
         Apercu.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Imprimer").PerformClick()
-        Assert.That(Environnement.Patienter(Function() Impressions().Length = 2 AndAlso Audits().Length = 2))
+        Assert.That(Environnement.Patienter(Function() Impressions().Length = 2 AndAlso Audits().Length = 2), Function() Impressions().Length & " impression(s), audits : " & String.Join(" | ", Audits()))
         Assert.That(Audits()(1), [Is].EqualTo("Impression" & vbTab & "Rapport A" & vbTab & C.Fichiers(0).Nom))
         Assert.That(Apercu.IsDisposed)
         C.Dispose()
@@ -67,6 +67,7 @@ Public Class Regles
         Assert.That(Impressions().Select(Function(l) Path.GetFileName(l.Split(vbTab(0))(1))), [Is].EqualTo({C.Fichiers(0).Nom, C.Fichiers(1).Nom}))
         Assert.That(Audits().Skip(1).Select(Function(l) l.Split(vbTab(0))(0)), [Is].EqualTo({"Impression", "Impression"}))
         Assert.That(Environnement.Patienter(Function() Not Fenetre.Visible))
+        Environnement.AttendreFinImpressionWord()
         C.Dispose()
     End Sub
 

@@ -72,6 +72,7 @@ Public Class Travaux
         Assert.That(Environnement.Patienter(Function() Audits().Length = 2))
         Assert.That(Impressions().Select(Function(l) Path.GetFileName(l.Split(vbTab(0))(1))), [Is].EqualTo({C.Fichiers(0).Nom, C.Fichiers(0).Nom, C.Fichiers(1).Nom}))
         Assert.That(Audits(), [Is].EqualTo({"Impression" & vbTab & "Rapport B" & vbTab & C.Fichiers(0).Nom, "Impression" & vbTab & "Rapport C" & vbTab & C.Fichiers(1).Nom}))
+        Environnement.AttendreFinImpressionWord()
         C.Dispose()
     End Sub
 
