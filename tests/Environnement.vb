@@ -128,6 +128,11 @@ Public MustInherit Class Travail
         End Try
     End Function
 
+    ''' <summary>The names of the files this test printed, in print order.</summary>
+    Protected Function FichiersImprimes() As String()
+        Return Impressions().Select(Function(l) Path.GetFileName(l.Split(vbTab(0))(1))).ToArray()
+    End Function
+
     Protected Shared Function Formulaire(Condition As Func(Of Form, Boolean)) As Form
         Dim Trouve As Form = Nothing
         Environnement.Patienter(Function()

@@ -36,7 +36,7 @@ Public Class Regles
         C.Executer()
         Assert.That(Environnement.Patienter(Function() Audits().Length = 2))
         Thread.Sleep(1500)
-        Assert.That(Impressions().Select(Function(l) Path.GetFileName(l.Split(vbTab(0))(1))), [Is].EqualTo({C.Fichiers(1).Nom}))
+        Assert.That(FichiersImprimes(), [Is].EqualTo({C.Fichiers(1).Nom}))
         C.Dispose()
     End Sub
 
@@ -64,7 +64,7 @@ Public Class Regles
                                              Menu.DropDownItems.OfType(Of ToolStripItem)().Single(Function(m) m.Text = "&Imprimer...").PerformClick()
                                          End Sub))
         Assert.That(Environnement.Patienter(Function() Audits().Length = 3))
-        Assert.That(Impressions().Select(Function(l) Path.GetFileName(l.Split(vbTab(0))(1))), [Is].EqualTo({C.Fichiers(0).Nom, C.Fichiers(1).Nom}))
+        Assert.That(FichiersImprimes(), [Is].EqualTo({C.Fichiers(0).Nom, C.Fichiers(1).Nom}))
         Assert.That(Audits().Skip(1).Select(Function(l) l.Split(vbTab(0))(0)), [Is].EqualTo({"Impression", "Impression"}))
         Assert.That(Environnement.Patienter(Function() Not Fenetre.Visible))
         Environnement.AttendreFinImpressionWord()

@@ -26,7 +26,7 @@ Public Class Travaux
         C.Imprimer = True
         C.Executer()
         Assert.That(Environnement.Patienter(Function() Impressions().Length = 3 AndAlso Audits().Length = 2))
-        Assert.That(Impressions().Select(Function(l) l.Split(vbTab(0))(1).EndsWith("-a.pdf")), [Is].EqualTo({True, True, False}).Or.EqualTo({True, False, True}).Or.EqualTo({False, True, True}))
+        Assert.That(FichiersImprimes(), [Is].EquivalentTo({C.Fichiers(0).Nom, C.Fichiers(0).Nom, C.Fichiers(1).Nom}))
         Assert.That(Impressions().All(Function(l) l.EndsWith(vbTab & "/p /h")))
         Assert.That(Audits(), [Is].EqualTo({"Impression" & vbTab & "Rapport A" & vbTab & C.Fichiers(0).Nom, "Impression" & vbTab & "Gros" & vbTab & C.Fichiers(1).Nom}))
         C.Dispose()
@@ -70,7 +70,7 @@ Public Class Travaux
         C.Imprimer = True
         C.Executer()
         Assert.That(Environnement.Patienter(Function() Audits().Length = 2))
-        Assert.That(Impressions().Select(Function(l) Path.GetFileName(l.Split(vbTab(0))(1))), [Is].EqualTo({C.Fichiers(0).Nom, C.Fichiers(0).Nom, C.Fichiers(1).Nom}))
+        Assert.That(FichiersImprimes(), [Is].EqualTo({C.Fichiers(0).Nom, C.Fichiers(0).Nom, C.Fichiers(1).Nom}))
         Assert.That(Audits(), [Is].EqualTo({"Impression" & vbTab & "Rapport B" & vbTab & C.Fichiers(0).Nom, "Impression" & vbTab & "Rapport C" & vbTab & C.Fichiers(1).Nom}))
         Environnement.AttendreFinImpressionWord()
         C.Dispose()
