@@ -17,7 +17,19 @@ Public Module Imprimante
     Public Sub Imprimer(Nom As String, Contenu As Byte(), Parametres As String)
         Dim Sortie As String = Dossier()
         File.WriteAllBytes(Path.Combine(Sortie, DateTime.Now.Ticks & "_" & Path.GetFileName(Nom)), Contenu)
-        File.AppendAllText(Path.Combine(Sortie, "impressions.log"), DateTime.Now.ToString("s") & vbTab & Nom & vbTab & Contenu.Length & vbTab & Parametres & vbLf)
+        ' Reader processes print at the same moment and Mono's appends do not exclude each other,
+        ' so a line could be lost: the process that creates the lock file writes, the others wait.
+        Dim Verrou As FileStream = Nothing
+        Do While Verrou Is Nothing
+            Try
+                Verrou = New FileStream(Path.Combine(Sortie, "impressions.verrou"), FileMode.CreateNew, FileAccess.Write, FileShare.None, 1, FileOptions.DeleteOnClose)
+            Catch ex As IOException
+                Threading.Thread.Sleep(10)
+            End Try
+        Loop
+        Using Verrou
+            File.AppendAllText(Path.Combine(Sortie, "impressions.log"), DateTime.Now.ToString("s") & vbTab & Nom & vbTab & Contenu.Length & vbTab & Parametres & vbLf)
+        End Using
     End Sub
 
 End Module
