@@ -33,6 +33,20 @@ Public Class Travaux
     End Sub
 
     <Test>
+    Public Sub ImprimePDF_ImprimeUnFichierPresentUneFoisEtSeFermeSurUnFichierAbsent()
+        Dim C = Composante("PDF")
+        For Each Nom In {"a.pdf", "absent.pdf"}
+            Dim Imprime As New AlsaLor.Impressions.ImprimePDF(C)
+            Imprime.OuvrirFichier(Path.Combine(Environnement.Servis, Nom))
+            Imprime.Imprimer()
+            Assert.That(Imprime.IsDisposed, [Is].EqualTo(Nom = "absent.pdf"), Nom)
+            Assert.That(FichiersImprimes(), [Is].EqualTo({"a.pdf"}), Nom)
+            Assert.That(Impressions()(0), Does.EndWith(vbTab & "printWithDialog"), Nom)
+            If Not Imprime.IsDisposed Then Imprime.Fermer()
+        Next
+    End Sub
+
+    <Test>
     Public Sub DOC_Visualisation_OuvreLeDocumentProtegeEtAuditeLaConsultation()
         Dim C = Composante("DOC", "b.doc|Rapport B|1", "c.doc|Rapport C|1")
         C.Visible = True
