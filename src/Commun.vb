@@ -172,7 +172,7 @@ Public Class Commun
         Dim luFichierChemin As String = RepertoireClient & "/" & RepertoireClientDossier & "/" & Guid & nom
 
         Try
-            Using FS As New System.IO.FileStream(luFichierChemin, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+            Using FS As New System.IO.FileStream(luFichierChemin, System.IO.FileMode.Create, System.IO.FileAccess.Write)
                 Dim luRecevoir As Integer = 0
 
                 ' Writing starts at offset 0 of the opened or newly created file.
@@ -205,6 +205,7 @@ Public Class Commun
 
         ' The working folder must exist, or GetFiles throws. Only names starting with this
         ' instance's Guid prefix are deleted, so files belonging to other instances stay.
+        If Not IO.Directory.Exists(RepertoireClient & "/" & RepertoireClientDossier & "/") Then Return
         For Each luFichier In IO.Directory.GetFiles(RepertoireClient & "/" & RepertoireClientDossier & "/")
             Dim luInfo As New IO.FileInfo(luFichier)
 
@@ -275,12 +276,13 @@ Public Class Commun
             ' ABC\XYZ. Only the first file is recorded. An empty list makes Fichiers(0) throw, and
             ' the warning is shown instead.
             oServices_Audits.Ajouter(IIf(Not String.IsNullOrEmpty(Fichiers.Domaine.Trim()), Fichiers.Domaine.ToUpper & "\", "") & Fichiers.Utilisateur.ToUpper, "Consultation", Fichiers(0).Libelle, Fichiers(0).Nom)
-            oServices_Audits.Dispose()
 
         Catch ex As Exception
             ' Shown from the audit thread rather than the UI thread, with the Warning icon from
             ' Erreurs.Audits.
             MessageBox.Show(Erreurs.Audits.Consultation.Message & Erreurs.General.Informations(ex), Erreurs.Audits.Consultation.Titre, Erreurs.Audits.Consultation.Boutons, Erreurs.Audits.Consultation.Icone)
+        Finally
+            oServices_Audits.Dispose()
         End Try
 
     End Sub
@@ -322,10 +324,11 @@ Public Class Commun
             Next
             ' If one Ajouter call throws, the remaining files are not recorded and the warning is
             ' shown.
-            oServices_Audits.Dispose()
 
         Catch ex As Exception
             MessageBox.Show(Erreurs.Audits.Impression.Message & Erreurs.General.Informations(ex), Erreurs.Audits.Impression.Titre, Erreurs.Audits.Impression.Boutons, Erreurs.Audits.Impression.Icone)
+        Finally
+            oServices_Audits.Dispose()
         End Try
 
     End Sub
@@ -362,10 +365,11 @@ Public Class Commun
             ' Records only the first file, under the action text Copie en mémoire, with the same
             ' identity rule as the other audits.
             oServices_Audits.Ajouter(IIf(Not String.IsNullOrEmpty(Fichiers.Domaine.Trim), Fichiers.Domaine.ToUpper & "\", "") & Fichiers.Utilisateur.ToUpper, "Copie en mémoire", Fichiers(0).Libelle, Fichiers(0).Nom)
-            oServices_Audits.Dispose()
 
         Catch ex As Exception
             MessageBox.Show(Erreurs.Audits.Copie.Message & Erreurs.General.Informations(ex), Erreurs.Audits.Copie.Titre, Erreurs.Audits.Copie.Boutons, Erreurs.Audits.Copie.Icone)
+        Finally
+            oServices_Audits.Dispose()
         End Try
 
     End Sub

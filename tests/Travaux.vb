@@ -116,6 +116,15 @@ Public Class Travaux
         Dim Chemins = {0, 1}.Select(Function(i) Path.Combine(Client, "RalneVik", C.Fichiers(i).Nom)).ToArray()
         Assert.That(File.ReadAllBytes(Chemins(0)), [Is].EqualTo(File.ReadAllBytes(Path.Combine(Environnement.Servis, "gros.pdf"))))
         Assert.That(File.ReadAllText(Chemins(1)), [Is].EqualTo("Texte du rapport B"))
+        ' The same component fetches a report again once the server's copy is shorter.
+        Dim Servi As String = Path.Combine(Environnement.Servis, Utilisateur & ".txt")
+        For Each Texte In {"Version longue du rapport", "Courte"}
+            File.WriteAllText(Servi, Texte)
+            C.Fichiers = New ListeFichiers
+            C.Fichiers.Ajouter(Utilisateur & ".txt", "Refait")
+            Assert.That(C.RecupererFichiers())
+            Assert.That(File.ReadAllText(Path.Combine(Client, "RalneVik", C.Fichiers(0).Nom)), [Is].EqualTo(Texte))
+        Next
         C.Dispose()
         Assert.That(Chemins.Any(AddressOf File.Exists), [Is].False)
     End Sub

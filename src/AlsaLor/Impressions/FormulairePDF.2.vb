@@ -277,8 +277,8 @@ Public Class FormulairePDF
         ZoneCachanteMenuContextuel = New Label
         ZoneCachanteMenuContextuel.Width = 100
         ZoneCachanteMenuContextuel.Height = 100
-        ZoneCachanteMenuContextuel.Left = e.X - 10
-        ZoneCachanteMenuContextuel.Top = e.Y - 10
+        ZoneCachanteMenuContextuel.Left = Me.PointToClient(e.Location).X - 10
+        ZoneCachanteMenuContextuel.Top = Me.PointToClient(e.Location).Y - 10
         Me.Controls.Add(ZoneCachanteMenuContextuel)
         ZoneCachanteMenuContextuel.Focus()
     End Sub
@@ -408,7 +408,12 @@ Public Class FormulairePDF
 #Region "mHook"
 
     Private Sub mHook_Mouse_Right_Down(ByVal ptLocat As System.Drawing.Point) Handles mHook.Mouse_Right_Down
-        GererSourisMenuContextuel(New System.Windows.Forms.MouseEventArgs(MouseButtons.Right, 1, ptLocat.X, ptLocat.Y, 0))
+        ' Only presses over this form open its menu, once the hook has returned, so the waits in
+        ' GererSourisMenuContextuel do not hold the desktop's mouse.
+        If Not Me.Bounds.Contains(ptLocat) Then Return
+        Me.BeginInvoke(New MethodInvoker(Sub()
+                                             GererSourisMenuContextuel(New System.Windows.Forms.MouseEventArgs(MouseButtons.Right, 1, ptLocat.X, ptLocat.Y, 0))
+                                         End Sub))
     End Sub
 
     Private Sub mHook_Mouse_Left_Down(ByVal ptLocat As System.Drawing.Point) Handles mHook.Mouse_Left_Down
@@ -485,7 +490,7 @@ Public Class FormulairePDF
         Private Declare Function SetWindowsHookEx Lib "user32" Alias "SetWindowsHookExA" (ByVal idHook As Integer, _
 	        ByVal lpfn As MouseProcDelegate, ByVal hmod As Integer, ByVal dwThreadId As Integer) As Integer
         Private Declare Function CallNextHookEx Lib "user32" (ByVal hHook As Integer, ByVal nCode As Integer, _
-	        ByVal wParam As Integer, ByVal lParam As MSLLHOOKSTRUCT) As Integer
+	        ByVal wParam As Integer, ByRef lParam As MSLLHOOKSTRUCT) As Integer
         Private Declare Function UnhookWindowsHookEx Lib "user32" (ByVal hHook As Integer) As Integer
         Private HookHandle As Integer
 

@@ -231,6 +231,7 @@ Partial Public Class PDF
     If DialogueImpression Then
       _DialogResult = FormEtatImpression.ShowDialog
     End If
+    FormEtatImpression.Dispose()
     Return _DialogResult
   End Function
 
@@ -288,14 +289,18 @@ Partial Public Class PDF
   Private Sub EvaluerVersionAcrobat(ByVal strInstallPath As String)
     Dim xNomValeur As String = ""
     Try
-      _ExecutableClientAcrobat = My.Computer.Registry.CurrentUser.OpenSubKey(strInstallPath, False).GetValue(xNomValeur).ToString
+      Using Cle As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(strInstallPath, False)
+        _ExecutableClientAcrobat = Cle.GetValue(xNomValeur).ToString
+      End Using
     Catch ex As Exception
       _ExecutableClientAcrobat = ""
     End Try
 
     If _ExecutableClientAcrobat = "" Then
       Try
-        _ExecutableClientAcrobat = My.Computer.Registry.LocalMachine.OpenSubKey(strInstallPath, False).GetValue(xNomValeur).ToString
+        Using Cle As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey(strInstallPath, False)
+          _ExecutableClientAcrobat = Cle.GetValue(xNomValeur).ToString
+        End Using
       Catch ex As Exception
         _ExecutableClientAcrobat = ""
       End Try
