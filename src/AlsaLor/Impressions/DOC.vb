@@ -190,11 +190,11 @@ Public Class DOC
         Dim frmImpression As New Impression(Fichiers)
         ' Starts at OK so that without the dialog printing goes ahead directly; any other dialog
         ' result skips printing and the audit.
-        Dim lngResultat As DialogResult = Windows.Forms.DialogResult.OK
+        Dim Resultat As DialogResult = Windows.Forms.DialogResult.OK
         If DialogueImpression Then
-            lngResultat = frmImpression.ShowDialog()
+            Resultat = frmImpression.ShowDialog()
         End If
-        If lngResultat = Windows.Forms.DialogResult.OK Then
+        If Resultat = Windows.Forms.DialogResult.OK Then
             Dim wordapp As New Word.ApplicationClass
             Try
                 'rendre invisible l'application word

@@ -64,7 +64,7 @@ Public Class ImprimePDF
         End Set
     End Property
 
-    Private Sub FormulairePDF_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub ImprimePDF_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Hide()
         Me.Visible = False
         Me.AcrobatReader.Hide()
