@@ -94,7 +94,7 @@ Partial Public Class PDF
         Continue For
       End If
       For IndexCopie = 1 To Fichiers.Item(IndexFichier).Copies
-        Shell("""" & RepertoireAcrobat.Replace("\", "\") & "\" & NomExecutable & """ /p " & ParamImpression & """" & CheminFichier & """", AppWinStyle.MinimizedNoFocus, False)
+        Shell("""" & RepertoireAcrobat & "\" & NomExecutable & """ /p " & ParamImpression & """" & CheminFichier & """", AppWinStyle.MinimizedNoFocus, False)
       Next
     Next
     AuditerImpression()
@@ -158,10 +158,10 @@ Partial Public Class PDF
   ''' the caller, including the constructor through EvaluerVersionAcrobat.
   ''' </summary>
   Private Sub ModificationRegistreAcrobatReader11()
-    Dim xChaine__0, bEnableEchoSignDetection_Sauvegarde, bEnableSignPane_Sauvegarde, bEnableFillSig_Sauvegarde As String
+    Dim bEnableEchoSignDetection, bEnableEchoSignDetection_Sauvegarde, bEnableSignPane_Sauvegarde, bEnableFillSig_Sauvegarde As String
     Dim bEnableSignPane, bEnableFillSig As String
 
-    xChaine__0 = "0"
+    bEnableEchoSignDetection = "0"
     bEnableEchoSignDetection_Sauvegarde = "0"
     bEnableSignPane_Sauvegarde = "0"
     bEnableFillSig_Sauvegarde = "0"
@@ -173,10 +173,10 @@ Partial Public Class PDF
     End If
 
     If Not My.Computer.Registry.LocalMachine.OpenSubKey(_RegistreAcrobat11_FeatureLockdown).GetValue("bEnableEchoSignDetection") Is Nothing Then
-      xChaine__0 = My.Computer.Registry.LocalMachine.OpenSubKey(_RegistreAcrobat11_FeatureLockdown).GetValue("bEnableEchoSignDetection")
-      bEnableEchoSignDetection_Sauvegarde = xChaine__0
+      bEnableEchoSignDetection = My.Computer.Registry.LocalMachine.OpenSubKey(_RegistreAcrobat11_FeatureLockdown).GetValue("bEnableEchoSignDetection")
+      bEnableEchoSignDetection_Sauvegarde = bEnableEchoSignDetection
     End If
-    My.Computer.Registry.LocalMachine.OpenSubKey(_RegistreAcrobat11_FeatureLockdown, True).SetValue("bEnableEchoSignDetection", xChaine__0, Microsoft.Win32.RegistryValueKind.DWord)
+    My.Computer.Registry.LocalMachine.OpenSubKey(_RegistreAcrobat11_FeatureLockdown, True).SetValue("bEnableEchoSignDetection", bEnableEchoSignDetection, Microsoft.Win32.RegistryValueKind.DWord)
 
     If Not My.Computer.Registry.LocalMachine.OpenSubKey(_RegistreAcrobat11_FeatureLockdown).GetValue("bEnableSignPane") Is Nothing Then
       bEnableSignPane = My.Computer.Registry.LocalMachine.OpenSubKey(_RegistreAcrobat11_FeatureLockdown).GetValue("bEnableSignPane")
