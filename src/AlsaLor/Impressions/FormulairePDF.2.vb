@@ -221,8 +221,8 @@ Public Class FormulairePDF
 #Region "ArrangmentsBoutons"
 
     Private Sub PlacerBoutonImprimer()
-        Dim CeciEstUneVariable As String = _Parent.VersionAcrobatClient
-        Select Case CeciEstUneVariable
+        Dim VersionClient As String = _Parent.VersionAcrobatClient
+        Select Case VersionClient
             Case "9.0"
                 btnImprimer.Height = 32
             Case "10.0"
@@ -240,8 +240,8 @@ Public Class FormulairePDF
     End Sub
 
     Private Sub PlacerBoutonFermer()
-        Dim CeciEstUneVariable As String = _Parent.VersionAcrobatClient
-        Select Case CeciEstUneVariable
+        Dim VersionClient As String = _Parent.VersionAcrobatClient
+        Select Case VersionClient
             Case "9.0"
                 btnFermer.Height = 32
             Case "10.0"
