@@ -127,7 +127,7 @@ Public Class DOC
         Dim objMenu As Microsoft.Office.Core.CommandBarPopup
         Dim objItemMenu As Microsoft.Office.Core.CommandBarControl
         'DEFINITION DU MENU "STANDARD" UTILISE POUR AVOIR DES MENUS CACHES QUI POURRONT ETRE REAFFICHES AU BESOIN
-        objBarreMenu = CType(objDocument.Application.CommandBars("Menu Bar"), Microsoft.Office.Core.CommandBar)
+        objBarreMenu = objDocument.Application.CommandBars("Menu Bar")
         'DEFINITION DES MENUS VISIBLES
         Dim arlListe As New ArrayList
         ' Both French and English captions are listed so the same filter works whatever the
@@ -149,7 +149,7 @@ Public Class DOC
                 End Try
             Else
                 'Parcourir les éléments du menu autorisés : Supprimer les non Autorisés
-                Dim objItemMenuVisible As Office.CommandBarControls = CType(objMenu.Controls, Office.CommandBarControls)
+                Dim objItemMenuVisible As Office.CommandBarControls = objMenu.Controls
                 For Each objItemMenu In objItemMenuVisible
                     ' Items are also stripped of "...", so "Imprimer..." matches "Imprimer"; in
                     ' the File menu only Print and Quit survive.
