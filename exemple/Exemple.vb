@@ -35,12 +35,23 @@ Module Exemple
         Next
 
         Composante.Executer()
-        Do While Application.OpenForms.Count > 0 OrElse Process.GetProcessesByName("AcroRd32").Length > 0
+        Do While Application.OpenForms.Count > 0 OrElse Process.GetProcessesByName("AcroRd32").Length > 0 OrElse LecteurSousMono()
             Application.DoEvents()
             Thread.Sleep(50)
         Loop
         ' The component's own threads (Word, audits) run on; Dispose comes once they have ended.
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Composante.Dispose()
     End Sub
+
+    ' Under Mono the reader runs as a process named mono-sgen, whose command line names AcroRd32.exe.
+    Function LecteurSousMono() As Boolean
+        For Each Processus In Process.GetProcesses()
+            Try
+                If IO.File.ReadAllText("/proc/" & Processus.Id & "/cmdline").Contains("AcroRd32.exe") Then Return True
+            Catch ex As Exception
+            End Try
+        Next
+        Return False
+    End Function
 
 End Module
